@@ -1,0 +1,61 @@
+Namespace PDAutils
+Public Module RegisterHKeys
+    Public Declare Function RegisterHotKey Lib "coredll.dll" (ByVal hWnd As IntPtr, ByVal id As Integer, ByVal Modifiers As KeyModifiers, ByVal key As Integer) As Boolean
+
+    <System.Runtime.InteropServices.DllImport("coredll.dll", EntryPoint:="UnregisterFunc1")> _
+    Private Function UnregisterFunc1(ByVal modifiers As KeyModifiers, ByVal keyID As Integer) As Boolean
+    End Function
+
+    ''' <summary>
+    ''' For each key code, UnregisterFunc1 releases the key from its current owner, then
+    ''' RegisterHotKey binds it to hWnd with the Windows modifier. The id is the same as the key
+    ''' code, so WM_HOTKEY reports the key directly.
+    ''' </summary>
+    Sub RegisterRecordKey(ByVal hWnd As IntPtr)
+        UnregisterFunc1(KeyModifiers.Windows, &HC1)
+        RegisterHotKey(hWnd, &HC1, KeyModifiers.Windows, &HC1)
+        UnregisterFunc1(KeyModifiers.Windows, &HC2)
+        RegisterHotKey(hWnd, &HC2, KeyModifiers.Windows, &HC2)
+        UnregisterFunc1(KeyModifiers.Windows, &HC3)
+        RegisterHotKey(hWnd, &HC3, KeyModifiers.Windows, &HC3)
+        UnregisterFunc1(KeyModifiers.Windows, &HC4)
+        RegisterHotKey(hWnd, &HC4, KeyModifiers.Windows, &HC4)
+        UnregisterFunc1(KeyModifiers.Windows, &HC5)
+        RegisterHotKey(hWnd, &HC5, KeyModifiers.Windows, &HC5)
+        UnregisterFunc1(KeyModifiers.Windows, &HC6)
+        RegisterHotKey(hWnd, &HC6, KeyModifiers.Windows, &HC6)
+        UnregisterFunc1(KeyModifiers.Windows, &HCA)
+        RegisterHotKey(hWnd, &HCA, KeyModifiers.Windows, &HCA)
+    End Sub
+
+End Module
+
+Public Class myMessageWindow : Inherits Microsoft.WindowsCE.Forms.MessageWindow
+    Public Const WM_HOTKEY As Integer = &H312
+    Private AppForm As frmMain
+    Public Sub New(ByVal AppForm As frmMain)
+        MyBase.New()
+        Me.AppForm = AppForm
+    End Sub
+
+    Public Sub ButtonPressed(ByVal button As Integer)
+        Beep()
+    End Sub
+
+    ''' <summary>
+    ''' WM_HOTKEY's wParam carries the id that was given to RegisterHotKey, which here is the key
+    ''' code. Every other message goes to the base handler so the window keeps working.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef msg As Microsoft.WindowsCE.Forms.Message)
+        Select Case msg.Msg
+            Case WM_HOTKEY
+                Me.ButtonPressed(msg.WParam.ToInt32)
+            Case Else
+                MyBase.WndProc(msg)
+        End Select
+    End Sub
+
+
+End Class
+
+End Namespace
