@@ -158,6 +158,43 @@ Partial Public Class GUIFactory
     End Class
     Private rbnArray As _rbnArray
 
+    ''' <summary>
+    ''' Returns the zero-based index of the first free radio button and grows the pool, with a
+    ''' matching answer label in lblQSingle, when every button is taken. The button comes back
+    ''' unchecked at the left of the question column, its label to its right; a grid row moves and
+    ''' sizes it again.
+    ''' </summary>
+    Private Function GetSingleSelect() As Integer
+        Dim index As Integer = 0
+        While index < rbnArray.Count
+            If Not rbnArray(index).InUse Then Exit While
+            index += 1
+        End While
+        Dim newbutton As QRadioButton
+        If index >= rbnArray.Count Then
+            newbutton = New QRadioButton
+            AddHandler newbutton.Click, AddressOf frmSurvey.RadioButton_Clicked
+            AddHandler newbutton.CheckedChanged, AddressOf frmSurvey.RadioButton_CheckedChanged
+            rbnArray.Add(newbutton)
+            lblQSingle.Add(New QTextLabel)
+        Else
+            newbutton = rbnArray(index)
+        End If
+
+        ' Unchecking a reused button must not reach the answer of the question it showed last.
+        RemoveHandler newbutton.CheckedChanged, AddressOf frmSurvey.RadioButton_CheckedChanged
+        newbutton.Checked = False
+        AddHandler newbutton.CheckedChanged, AddressOf frmSurvey.RadioButton_CheckedChanged
+        newbutton.Toggle = False
+        newbutton.Left = Me.numWidth
+        newbutton.Width = Me._Indent - Me.numWidth
+        newbutton.Height = Me.fontHeight
+        lblQSingle(index).Left = Me._Indent
+        lblQSingle(index).Width = Me.pnlWidth - Me._Indent
+        newbutton.InUse = True
+        Return index
+    End Function
+
 
     ''' <summary>
     ''' Same claim rules as Qpanel: 1-based, and requested in order with no gaps.
@@ -231,6 +268,37 @@ Partial Public Class GUIFactory
         End Property
     End Class
     Private cbxArray As _cbxArray
+
+    ''' <summary>
+    ''' The same as GetSingleSelect for check boxes, with their answer labels in lblQMulti.
+    ''' </summary>
+    Private Function GetMultiSelect() As Integer
+        Dim index As Integer = 0
+        While index < cbxArray.Count
+            If Not cbxArray(index).InUse Then Exit While
+            index += 1
+        End While
+        Dim newbox As QCheckBox
+        If index >= cbxArray.Count Then
+            newbox = New QCheckBox
+            AddHandler newbox.CheckedChanged, AddressOf frmSurvey.CheckBox_CheckedChanged
+            cbxArray.Add(newbox)
+            lblQMulti.Add(New QTextLabel)
+        Else
+            newbox = cbxArray(index)
+        End If
+
+        RemoveHandler newbox.CheckedChanged, AddressOf frmSurvey.CheckBox_CheckedChanged
+        newbox.Checked = False
+        AddHandler newbox.CheckedChanged, AddressOf frmSurvey.CheckBox_CheckedChanged
+        newbox.Left = Me.numWidth
+        newbox.Width = Me._Indent - Me.numWidth
+        newbox.Height = Me.fontHeight
+        lblQMulti(index).Left = Me._Indent
+        lblQMulti(index).Width = Me.pnlWidth - Me._Indent
+        newbox.InUse = True
+        Return index
+    End Function
     Public ReadOnly Property QMultiSelect(ByVal index As Integer) As QCheckBox
         Get
             index -= 1
@@ -284,6 +352,46 @@ Partial Public Class GUIFactory
         End Property
     End Class
     Private TFArray As _tfArray
+
+    ''' <summary>
+    ''' Returns the zero-based index of the first free true/false control, growing the pool when
+    ''' all are taken. Its three buttons stand side by side across the question column, one line
+    ''' high, and come back unchecked.
+    ''' </summary>
+    Private Function GetTF() As Integer
+        Dim index As Integer = 0
+        While index < TFArray.Count
+            If Not TFArray(index).InUse Then Exit While
+            index += 1
+        End While
+        Dim newTF As QTrueFalse
+        If index >= TFArray.Count Then
+            newTF = New QTrueFalse
+            TFArray.Add(newTF)
+        Else
+            newTF = TFArray(index)
+        End If
+
+        Dim buttonWidth As Integer = Me.queWidth \ 3
+        Dim button As QRadioButton
+        For Each button In New QRadioButton() {newTF.QTrue, newTF.QFalse, newTF.QNotSure}
+            RemoveHandler button.CheckedChanged, AddressOf frmSurvey.TFButton_CheckedChanged
+            button.Checked = False
+            AddHandler button.CheckedChanged, AddressOf frmSurvey.TFButton_CheckedChanged
+            button.Top = 0
+            button.Width = buttonWidth
+            button.Height = Me.fontHeight
+        Next
+        newTF.QTrue.Left = 0
+        newTF.QFalse.Left = buttonWidth
+        newTF.QNotSure.Left = buttonWidth * 2
+        newTF.QNotSure.Width = Me.queWidth - (buttonWidth * 2)
+        newTF.Left = Me.numWidth
+        newTF.Width = Me.queWidth
+        newTF.Height = Me.fontHeight
+        newTF.InUse = True
+        Return index
+    End Function
     Public ReadOnly Property QTF(ByVal index As Integer) As QTrueFalse
         Get
             index -= 1
@@ -324,6 +432,32 @@ Partial Public Class GUIFactory
     End Class
     Private txtArray As _txtArray
 
+    ''' <summary>
+    ''' Returns the zero-based index of the first free text box, growing the pool when all are
+    ''' taken. It spans the question column.
+    ''' </summary>
+    Private Function GetFillin() As Integer
+        Dim index As Integer = 0
+        While index < txtArray.Count
+            If Not txtArray(index).InUse Then Exit While
+            index += 1
+        End While
+        Dim newtext As QTextBox
+        If index >= txtArray.Count Then
+            newtext = New QTextBox
+            AddHandler newtext.GotFocus, AddressOf frmSurvey.TxtFillin_GotFocus
+            AddHandler newtext.LostFocus, AddressOf frmSurvey.TxtFillin_LostFocus
+            AddHandler newtext.Validating, AddressOf frmSurvey.TxtFillin_Validating
+            txtArray.Add(newtext)
+        Else
+            newtext = txtArray(index)
+        End If
+        newtext.Left = Me.numWidth
+        newtext.Width = Me.queWidth
+        newtext.InUse = True
+        Return index
+    End Function
+
     Public ReadOnly Property QFillin(ByVal index As Integer) As QTextBox
         Get
             index -= 1
@@ -362,6 +496,31 @@ Partial Public Class GUIFactory
         End Property
     End Class
     Private lstArray As _lstArray
+
+    ''' <summary>
+    ''' Returns the zero-based index of the first free list, growing the pool when all are taken.
+    ''' It is a drop-down list across the question column, as the device's combo box always is.
+    ''' </summary>
+    Private Function GetListBox() As Integer
+        Dim index As Integer = 0
+        While index < lstArray.Count
+            If Not lstArray(index).InUse Then Exit While
+            index += 1
+        End While
+        Dim newlist As QListBox
+        If index >= lstArray.Count Then
+            newlist = New QListBox
+            newlist.DropDownStyle = ComboBoxStyle.DropDownList
+            AddHandler newlist.SelectedIndexChanged, AddressOf frmSurvey.CbxList_SelectedIndexChanged
+            lstArray.Add(newlist)
+        Else
+            newlist = lstArray(index)
+        End If
+        newlist.Left = Me.numWidth
+        newlist.Width = Me.queWidth
+        newlist.InUse = True
+        Return index
+    End Function
 
     Public ReadOnly Property QCombobox(ByVal index As Integer) As QListBox
         Get

@@ -82,7 +82,7 @@ Public Class HTMLlabel
                 lFont = New System.Drawing.Font("Tahoma", 9, Me._style) 'style has changed so we need a new font
             End If
             If temp1.Length > 0 Then
-                x1 = e.Graphics.MeasureString(temp1, lFont) 'get the size
+                x1 = e.Graphics.MeasureString(temp1, lFont, New PointF(0, 0), New StringFormat(StringFormatFlags.MeasureTrailingSpaces)) 'get the size, with the space after the word
                 ' A word that will not fit starts a new line. Example: at x 200 on a 240-wide
                 ' label, a 50-pixel word moves to x 0, one line lower.
                 If (x + x1.Width) > Me.Width Then 'news the space

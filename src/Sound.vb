@@ -130,7 +130,7 @@ Public Class Sound
 		GetVolume = value
 	End Function
 	Public Declare Function WCE_PlaySound Lib "CoreDll.dll" _
-	 Alias "PlaySound" (ByVal szSound As String, ByVal hMod As IntPtr, _
+	 Alias "PlaySound" (<MarshalAs(UnmanagedType.LPStr)> ByVal szSound As String, ByVal hMod As IntPtr, _
 	 ByVal flags As Integer) As Integer
 	Public Declare Function WCE_PlaySoundBytes Lib "CoreDll.dll" _
 	 Alias "PlaySound" (ByVal szSound As Byte(), ByVal hMod As IntPtr, _

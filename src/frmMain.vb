@@ -42,7 +42,7 @@ Public Class frmMain
         'Get current directory, assume ini is there 
 
         appPath = System.IO.Path.GetDirectoryName( _
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString() _
+            System.Reflection.Assembly.GetExecutingAssembly().Location _
             ) & "\SEDCA.ini"
         'Read initialization file
 
@@ -187,7 +187,7 @@ Public Class frmMain
     Private Sub cbxTraceLog_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxTraceLog.CheckStateChanged
         If cbxTraceLog.Checked = True Then
             lblTraceLog.Visible = True
-            lblTraceLog.Text = "TraceLog: SEDCALog.txt"
+            lblTraceLog.Text = "TraceLog: SEDCATrace.txt"
             bolTraceLog = True
         Else
             lblTraceLog.Visible = False
@@ -394,6 +394,7 @@ Public Class frmMain
             SectionHeader = CInt(BinaryReader.ReadInt32)
             bolAdminPage = False
             CurrentCheckBox = BinaryReader.ReadInt32
+            intMatrixStack = New Stack()
             BinaryReader.Close()
             intFile.Close()
 
@@ -533,11 +534,12 @@ Public Class frmMain
 
         If System.IO.Directory.Exists(Me.txtSoundsDir.Text) Then WavPath = Me.txtSoundsDir.Text
 
+        strSkipped = txtSkippedVal.Text
         bolBtnBack = cbxBackEnabled.Checked
         bolSupQNum = cbxSuppressNum.Checked
         pnlOptions.Visible = False
         appPath = System.IO.Path.GetDirectoryName( _
-                    System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString() _
+                    System.Reflection.Assembly.GetExecutingAssembly().Location _
                     ) & "\SEDCA.ini"
         Dim fs As System.IO.FileStream
         Dim writer As System.IO.StreamWriter

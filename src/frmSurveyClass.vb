@@ -264,7 +264,7 @@ Public Class frmSurveyClass
         'Write QuestionID and Answer to Trace Log
         If bolTraceLog Then
             Try
-                fsLog = New FileStream(storagePath & "\VALNOLIXTrace.txt", FileMode.Append)
+                fsLog = New FileStream(storagePath & "\SEDCATrace.txt", FileMode.Append)
                 wLog = New StreamWriter(fsLog)
                 wLog.AutoFlush = True
                 If SurveyQ(CurrentQuestion - 1).QType = QType.FillIn Then
@@ -393,7 +393,7 @@ Public Class frmSurveyClass
             'Write QuestionID and Answer to Trace Log
             If bolTraceLog Then
                 Try
-                    fsLog = New FileStream(storagePath & "\VALNOLIXTrace.txt", FileMode.Append)
+                    fsLog = New FileStream(storagePath & "\SEDCATrace.txt", FileMode.Append)
                     wLog = New StreamWriter(fsLog)
                     wLog.AutoFlush = True
                     If SurveyQ(CurrentQuestion).QType = QType.FillIn Then
@@ -742,8 +742,9 @@ Public Class frmSurveyClass
                     CurrentPage += 1
                     Call fillPage()
                 Loop
-                ' Walks back to the first question of the last laid-out page so loadSurvey
-                ' redisplays it whole.
+                ' Walks back from the last question laid out to the first question of its page
+                ' so loadSurvey redisplays it whole.
+                CurrentQuestion = CurrentQuestion - 1
                 Do While SurveyQ(CurrentQuestion).Page = CurrentPage
                     CurrentQuestion = CurrentQuestion - 1
                 Loop
@@ -928,7 +929,7 @@ Public Class frmSurveyClass
     Sub fillPage()
         lblPage.Text = CurrentPage
         'Fill labels till last question or out of room for first non-label question
-        Do While scrnTop <= pnlControl.Top And CurrentQuestion < intQuestions
+        Do While scrnTop <= pnlControl.Top And CurrentQuestion <= intQuestions
             If (SurveyQ(CurrentQuestion).AdminPage <> bolAdminPage) Then
                 bolAdminPage = False
                 scrnTop = scrnMax
@@ -1159,14 +1160,14 @@ Public Class frmSurveyClass
                     End If
                     strQuestions = strQuestions & SurveyQ(i).QID & ","
                 End If
-                ' A blank fill-in exports '' and a skipped one exports strSkipped twice.
+                ' A blank fill-in exports '' and a skipped one exports strSkipped.
                 ' Otherwise the trimmed text is quoted.
                 If SurveyQ(i).QType = QType.FillIn Then
                     If SurveyQ(i).DefaultAnswer = "" Then
                         strAnswers += "'',"
                     Else
                         If SurveyQ(i).DefaultAnswer = "0" Then
-                            strAnswers = strAnswers & strSkipped & strSkipped & ","
+                            strAnswers = strAnswers & strSkipped & ","
                         Else
                             strAnswers = strAnswers & "'" & Trim(SurveyQ(i).AnswerText(1)) & "',"
                         End If
@@ -1313,7 +1314,7 @@ Public Class frmSurveyClass
         pnlOldQ.Controls.Add(tempPanel)
         Select Case SurveyQ(OldQuestion).QType
             Case QType.MultipleChoiceChooseMultiple
-                If SurveyQ(CurrentQuestion).CheckBox Then
+                If SurveyQ(OldQuestion).CheckBox Then
                     Call LoadMatrixHeader(CurrentQ, tempPanel, CInt(intMatrixStack.Peek))
                     'Add MatrixHeader to pnlConflict
                     tempPanel.Visible = True
@@ -1325,7 +1326,7 @@ Public Class frmSurveyClass
                 Call LoadMultiSelect(CurrentQ, tempPanel, OldQuestion)
 
             Case QType.MultipleChoiceChooseOne
-                If SurveyQ(CurrentQuestion).CheckBox Then
+                If SurveyQ(OldQuestion).CheckBox Then
                     Call LoadMatrixHeader(CurrentQ, tempPanel, CInt(intMatrixStack.Peek))
                     'Add MatrixHeader to pnlConflict
                     tempPanel.Visible = True
@@ -1357,7 +1358,7 @@ Public Class frmSurveyClass
         pnlOldQ.Controls.Add(tempPanel2)
         Select Case SurveyQ(ConflictQuest).QType
             Case QType.MultipleChoiceChooseMultiple
-                If SurveyQ(CurrentQuestion).CheckBox Then
+                If SurveyQ(ConflictQuest).CheckBox Then
                     Call LoadMatrixHeader(CurrentQ, tempPanel2, CInt(intMatrixStack.Peek))
                     tempPanel2.Visible = True
                     scrnTop += tempPanel2.Height
@@ -1368,7 +1369,7 @@ Public Class frmSurveyClass
                 Call LoadMultiSelect(CurrentQ, tempPanel2, ConflictQuest)
 
             Case QType.MultipleChoiceChooseOne
-                If SurveyQ(CurrentQuestion).CheckBox Then
+                If SurveyQ(ConflictQuest).CheckBox Then
                     Call LoadMatrixHeader(CurrentQ, tempPanel2, CInt(intMatrixStack.Peek))
                     tempPanel2.Visible = True
                     scrnTop += tempPanel2.Height
@@ -1376,10 +1377,15 @@ Public Class frmSurveyClass
                     pnlOldQ.Controls.Add(tempPanel2)
                     tempPanel2.Top = scrnTop
                 End If
+                ' btnOK reads the current question back from these slots.
+                lowButton = CurrentButton
                 Call LoadSingleSelect(CurrentQ, tempPanel2, ConflictQuest)
+                highButton = CurrentButton - 1
             Case QType.TrueFalse
+                lowButton = CurrentTF
                 Call LoadTrueFalse(CurrentQ, tempPanel2, ConflictQuest)
             Case QType.List
+                lowButton = CurrentListBox
                 Call LoadList(CurrentQ, tempPanel2, ConflictQuest)
             Case QType.FillIn
                 Call LoadFillin(CurrentQ, tempPanel2, ConflictQuest)
@@ -1605,6 +1611,7 @@ Public Class frmSurveyClass
             'Form MatrixHeader Prompt
             Dim tempLabel As HTMLlabel
             tempLabel = tempQpanel.Qlabel
+            tempLabel.Text = SurveyQ(tempQuestion).Text
             tempLabel.Height = tempLabel.LayoutHeight + 6
             'Calculate Width and Top & Left position of Column Header Labels
             Dim tempWidth As Integer
@@ -1617,7 +1624,7 @@ Public Class frmSurveyClass
                 tempQlabel.Left = (tempWidth * (i - CurrentMatrix - 1)) + 80
                 tempQlabel.Width = tempWidth
                 tempQlabel.TextAlign = ContentAlignment.TopCenter
-                tempQlabel.Text = SurveyQ(tempQuestion).AnswerText(i - 1)
+                tempQlabel.Text = SurveyQ(tempQuestion).AnswerText(i - CurrentMatrix)
                 tempQpanel.Controls.Add(tempQlabel)
                 tempQlabel.Visible = True
             Next
@@ -1626,7 +1633,7 @@ Public Class frmSurveyClass
             tempLabel.Visible = True
             intLastMatrixHeader = tempQuestion
             intMatrixStack.Push(tempQuestion)
-            CurrentMatrix += i
+            CurrentMatrix = i
             tempQuestion += 1
             panelnum += 1
             scrnTop += tempQpanel.Height
@@ -1651,7 +1658,7 @@ Public Class frmSurveyClass
         'Check whether some or all of Question is Visible in Window
         'or first Q.  It is OK to show first part of a big Q
         'If at least a portion of Q is within Screen and we're not in another Matrix Row
-        If (pnlControl.Top > scrnTop + SurveyQ(CurrentQuestion).screenHeight) Or panelnum = 1 Then
+        If (pnlControl.Top > scrnTop + SurveyQ(tempQuestion).screenHeight) Or panelnum = 1 Then
             tempQpanel.Qnum = tempQuestion
             tempQlabel1 = tempQpanel.Nlabel
             tempQlabel = tempQpanel.Qlabel
@@ -1691,8 +1698,8 @@ Public Class frmSurveyClass
                     tempRow = i - (CurrentButton - 1)
                     tempQbutton = myFactory.QSingleSelect(i)
                     tempAnswerLabel = myFactory.SingleLabel(i)
-                    If Not SurveyQ(tempQuestion)(i).SoundName = "" Then
-                        voiceQue.Enqueue(SurveyQ(tempQuestion)(i).SoundName)
+                    If Not SurveyQ(tempQuestion)(tempRow).SoundName = "" Then
+                        voiceQue.Enqueue(SurveyQ(tempQuestion)(tempRow).SoundName)
                         tempQpanel.AnswerSounds = True
                     End If
                     tempQbutton.Top = tempTop
@@ -1721,7 +1728,7 @@ Public Class frmSurveyClass
 
             ' A nonzero HighQ marks that this page has sound for the play, pause and volume
             ' icons.
-            If SurveyQ(CurrentQuestion).SoundName <> "" Then
+            If SurveyQ(tempQuestion).SoundName <> "" Then
                 HighQ = panelnum
             End If
             panelnum += 1
@@ -1749,7 +1756,7 @@ Public Class frmSurveyClass
         tempQpanel.Top = scrnTop
         'Check whether some or all of Question is Visible in Window
         'If at least a portion of Q is within Screen and we're not in another Matrix Row
-        If (pnlControl.Top > scrnTop + SurveyQ(CurrentQuestion).screenHeight) Or panelnum = 1 Then
+        If (pnlControl.Top > scrnTop + SurveyQ(tempQuestion).screenHeight) Or panelnum = 1 Then
             tempQlabel1 = tempQpanel.Nlabel
             If Not bolSupQNum Then
                 tempQlabel1.Text = Trim$(Str(CurrentNumber)) & ")"
@@ -1790,8 +1797,8 @@ Public Class frmSurveyClass
                     tempAnswerLabel = myFactory.MultiLabel(i)
                     tempQpanel.Controls.Add(tempQcheckbox)
                     tempQpanel.Controls.Add(tempAnswerLabel)
-                    If Not SurveyQ(tempQuestion)(i).SoundName = "" Then
-                        voiceQue.Enqueue(SurveyQ(tempQuestion)(i).SoundName)
+                    If Not SurveyQ(tempQuestion)(tempRow).SoundName = "" Then
+                        voiceQue.Enqueue(SurveyQ(tempQuestion)(tempRow).SoundName)
                         tempQpanel.AnswerSounds = True
                     End If
                     tempAnswerLabel.Text = SurveyQ(tempQuestion).AnswerText(tempRow)
@@ -1815,7 +1822,7 @@ Public Class frmSurveyClass
             tempQlabel1.Visible = True
             tempQpanel.Visible = True
             CurrentCheckBox = i
-            If SurveyQ(CurrentQuestion).SoundName <> "" Then
+            If SurveyQ(tempQuestion).SoundName <> "" Then
                 HighQ = panelnum
             End If
             panelnum += 1
@@ -1838,7 +1845,7 @@ Public Class frmSurveyClass
         tempQpanel.Top = scrnTop
         'Check whether some or all of Question is Visible in Window
         'If at least a portion of Q is within Screen and we're not in another Matrix Row
-        If (pnlControl.Top > scrnTop + SurveyQ(CurrentQuestion).screenHeight) Or panelnum = 1 Then
+        If (pnlControl.Top > scrnTop + SurveyQ(tempQuestion).screenHeight) Or panelnum = 1 Then
             tempQpanel.Qnum = tempQuestion
             tempQlabel1 = tempQpanel.Nlabel
             If Not bolSupQNum Then
@@ -1889,7 +1896,7 @@ Public Class frmSurveyClass
             tempHTML.Visible = True
             tempQlabel1.Visible = True
             tempQpanel.Visible = True
-            If SurveyQ(CurrentQuestion).SoundName <> "" Then
+            If SurveyQ(tempQuestion).SoundName <> "" Then
                 HighQ = panelnum
             End If
             CurrentQuestion += 1
@@ -1912,7 +1919,7 @@ Public Class frmSurveyClass
         tempQpanel.Top = scrnTop
         'Check whether some or all of Question is Visible in Window
         'If at least a portion of Q is within Screen and we're not in another Matrix Row
-        If (pnlControl.Top > scrnTop + SurveyQ(CurrentQuestion).screenHeight) Or panelnum = 1 Then
+        If (pnlControl.Top > scrnTop + SurveyQ(tempQuestion).screenHeight) Or panelnum = 1 Then
             tempQlabel1 = tempQpanel.Nlabel
             If Not bolSupQNum Then
                 tempQlabel1.Text = Trim$(Str(CurrentNumber)) & ")"
@@ -1943,7 +1950,7 @@ Public Class frmSurveyClass
             tempQlabel1.Visible = True
             tempQCombobox.Visible = True
             tempQpanel.Visible = True
-            If SurveyQ(CurrentQuestion).SoundName <> "" Then
+            If SurveyQ(tempQuestion).SoundName <> "" Then
                 HighQ = panelnum
             End If
             panelnum += 1
@@ -1967,7 +1974,7 @@ Public Class frmSurveyClass
         tempQpanel.Top = scrnTop
         'Check whether some or all of Question is Visible in Window 
         'If at least a portion of Q is within Screen and we're not in another Matrix Row
-        If (pnlControl.Top > (scrnTop + SurveyQ(CurrentQuestion).screenHeight)) Or panelnum = 1 Then
+        If (pnlControl.Top > (scrnTop + SurveyQ(tempQuestion).screenHeight)) Or panelnum = 1 Then
             tempQlabel1 = tempQpanel.Nlabel
             If Not bolSupQNum Then
                 tempQlabel1.Text = Trim$(Str(CurrentNumber)) & ")"
@@ -1998,14 +2005,13 @@ Public Class frmSurveyClass
             tempQTextBox.Visible = True
             ' Clears a stale flag from an earlier page so LostFocus is handled normally.
             myValidating = False
-            If SurveyQ(CurrentQuestion).SoundName <> "" Then
+            If SurveyQ(tempQuestion).SoundName <> "" Then
                 HighQ = panelnum
             End If
             panelnum += 1
             CurrentQuestion += 1
             CurrentNumber += 1
             CurrentFillin += 1
-            scrnTop = tempQpanel.Top + tempQpanel.Height
             scrnTop += (tempQpanel.Height + 6)
             If scrnTop > pnlControl.Top Then
                 Call ScrollQ()
