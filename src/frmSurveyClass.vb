@@ -46,6 +46,7 @@ Public Class frmSurveyClass
         Me.Refresh()
         ' The factory is created after SetOrientation so vCenter and hCenter are already set.
         myFactory = New GUIFactory(Me)
+        myFactory.Width = pnlControl.Width
         VScrollBar1.Bounds = New Rectangle((hCenter * 2), 0, 12, (vCenter * 2) - VScrollBar1.Width)
         VScrollBar1.BringToFront()
         Me.tbrVolume.Value = GetVolume()

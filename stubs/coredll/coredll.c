@@ -8,14 +8,19 @@
 static unsigned int volume = 0xFFFFFFFFu;
 
 /* Returns 1 when asked to stop (a NULL sound), for sound bytes in memory, or when the named
-   file can be opened for reading; 0 otherwise. */
+   file can be opened for reading; 0 otherwise. Names are device paths, with backslashes. */
 int PlaySound(const char *sound, void *hmod, int flags)
 {
+    char path[4096];
+    size_t i;
     FILE *f;
     (void)hmod;
     if (sound == NULL || (flags & SND_MEMORY))
         return 1;
-    f = fopen(sound, "rb");
+    for (i = 0; sound[i] != '\0' && i < sizeof path - 1; i++)
+        path[i] = sound[i] == '\\' ? '/' : sound[i];
+    path[i] = '\0';
+    f = fopen(path, "rb");
     if (f == NULL)
         return 0;
     fclose(f);

@@ -124,6 +124,11 @@ Public Class Interview
         Survey.btnBack.PerformClick()
     End Sub
 
+    ''' <summary>Raises a control's own event, such as OnClick, as a tap on it would.</summary>
+    Public Shared Sub Tap(ByVal target As Control, ByVal onEvent As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {e})
+    End Sub
+
     Public Function Results() As String()
         Return File.ReadAllLines(PathOf("results.txt"))
     End Function
