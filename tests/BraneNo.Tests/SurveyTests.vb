@@ -132,23 +132,27 @@ Public Class SurveyTests
         Ui.Run(Sub()
                    Dim run As New Interview()
                    Dim svy As New SurveyBuilder()
-                   svy.Add("AGE", QType.MultipleChoiceChooseOne, "Age group?", "Child", "Adult")
+                   svy.Add("AGE", QType.MultipleChoiceChooseOne, "Age group?", "Child", "Adult", "Senior").PageBrk = True
+                   svy.Add("PETS", QType.MultipleChoiceChooseOne, "Do you have pets?", "Yes", "No")
                    Dim drive As Question = svy.Add("DRIVE", QType.MultipleChoiceChooseOne, "Do you drive?", "Yes", "No")
                    drive.LogicQ = 0
                    drive.LogicCompare = "="
                    drive.LogicPrompt = "Children do not drive."
                    run.Begin(svy)
                    run.Choose(1, "1")
-                   run.Choose(2, "1")
+                   run.NextPage()
+                   run.Choose(2, "2")
+                   run.Choose(3, "1")
                    Ui.Answers.Enqueue("Yes")
                    run.NextPage()
                    Assert.Equal("Children do not drive." & vbNewLine & "Do you want to change your earlier answer?", Ui.Messages.Single())
                    Assert.True(CType(run.Choice(1, "1"), RadioButton).Checked)
-                   Assert.False(run.Panel(2).Enabled)
+                   Assert.True(CType(run.Choice(3, "1"), RadioButton).Checked)
+                   Assert.False(run.Panel(3).Enabled)
                    run.Choose(1, "2")
                    run.Survey.btnOK.PerformClick()
                    Dim results() As String = run.Results()
-                   Assert.Equal("2,1,", results(2))
+                   Assert.Equal("2,2,1,", results(2))
                    Assert.Equal(New String() {"*** Corrected Answers ***", "DRIVE,", "1,"}, results.Skip(3))
                End Sub)
     End Sub
