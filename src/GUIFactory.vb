@@ -355,8 +355,8 @@ Partial Public Class GUIFactory
 
     ''' <summary>
     ''' Returns the zero-based index of the first free true/false control, growing the pool when
-    ''' all are taken. Its three buttons stand side by side across the question column, one line
-    ''' high, and come back unchecked.
+    ''' all are taken. Its three buttons stand side by side in the question column, one line high,
+    ''' and come back unchecked.
     ''' </summary>
     Private Function GetTF() As Integer
         Dim index As Integer = 0
@@ -372,20 +372,19 @@ Partial Public Class GUIFactory
             newTF = TFArray(index)
         End If
 
-        Dim buttonWidth As Integer = Me.queWidth \ 3
+        ' Each button is as wide as its text and the round box before it, next to the one before.
+        Dim buttonLeft As Integer = 0
         Dim button As QRadioButton
         For Each button In New QRadioButton() {newTF.QTrue, newTF.QFalse, newTF.QNotSure}
             RemoveHandler button.CheckedChanged, AddressOf frmSurvey.TFButton_CheckedChanged
             button.Checked = False
             AddHandler button.CheckedChanged, AddressOf frmSurvey.TFButton_CheckedChanged
             button.Top = 0
-            button.Width = buttonWidth
+            button.Left = buttonLeft
+            button.Width = TextRenderer.MeasureText(button.Text, frmSurvey.Font).Width + Me.fontHeight
             button.Height = Me.fontHeight
+            buttonLeft = button.Right
         Next
-        newTF.QTrue.Left = 0
-        newTF.QFalse.Left = buttonWidth
-        newTF.QNotSure.Left = buttonWidth * 2
-        newTF.QNotSure.Width = Me.queWidth - (buttonWidth * 2)
         newTF.Left = Me.numWidth
         newTF.Width = Me.queWidth
         newTF.Height = Me.fontHeight
