@@ -228,7 +228,7 @@ Partial Public Class frmMain
         '
         Me.btnStart.Enabled = False
         Me.btnStart.Location = New System.Drawing.Point(8, 186)
-        Me.btnStart.Size = New System.Drawing.Size(224, 20)
+        Me.btnStart.Size = New System.Drawing.Size(224, 24)
         Me.btnStart.Text = "Start Survey "
         '
         'cbxTraceLog

@@ -477,7 +477,7 @@ Public Class frmMain
 
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
         bolTraceLog = False
-        Me.Close()
+        Application.Exit()
 
     End Sub
 

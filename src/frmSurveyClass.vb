@@ -602,7 +602,10 @@ Public Class frmSurveyClass
             FillinGotFocus = False
             InputPanel1.Enabled = False
             VScrollBar1.Value = 0
-            Call ScrollQ()
+            'scroll back only if GotFocus scrolled for the keyboard
+            If pnlControl.Top > InputPanel1.Bounds.Top Then
+                Call ScrollQ()
+            End If
             VScrollBar1.Visible = False
         End If
         myValidating = False
@@ -626,10 +629,10 @@ Public Class frmSurveyClass
             If myPanel.Top < 0 Then
                 VScrollBar1.Value -= (0 - myPanel.Top)
             End If
+            Application.DoEvents()
         End If
 
         myTextBox.SelectAll()
-        Application.DoEvents()
     End Sub
 
     ''' <summary>

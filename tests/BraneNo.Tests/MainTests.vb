@@ -1,5 +1,14 @@
 Public Class MainTests
 
+    ''' <summary>A fill-in and a choose-one on the admin page, then the respondent's page.</summary>
+    Private Shared Function AdminPage() As SurveyBuilder
+        Dim svy As New SurveyBuilder()
+        svy.Add("ID", QType.FillIn, "Interviewer ID").AdminPage = True
+        svy.Add("SITE", QType.MultipleChoiceChooseOne, "Site", "North", "South").AdminPage = True
+        svy.Add("FRUIT", QType.MultipleChoiceChooseOne, "Do you like fruit?", "Yes", "No")
+        Return svy
+    End Function
+
     <Fact>
     Public Sub KeycodeUnlocksTheMainWindowWithItsLogo()
         Ui.Run(Sub()
@@ -9,6 +18,17 @@ Public Class MainTests
                    Assert.True(run.Main.Visible)
                    Assert.Equal("9999", strKeycode)
                    Assert.Equal(New Size(78, 78), run.Main.pbxLogo.Image.Size)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FileExitRightAfterTheKeycodeEndsTheProgram()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   run.Start()
+                   run.Main.mnuFileExit.PerformClick()
+                   Assert.Empty(Ui.Messages)
+                   Assert.DoesNotContain(run.Main, Application.OpenForms.Cast(Of Form)())
                End Sub)
     End Sub
 
@@ -55,10 +75,7 @@ Public Class MainTests
     Public Sub PreloadAnswersTheAdminPage()
         Ui.Run(Sub()
                    Dim run As New Interview()
-                   Dim svy As New SurveyBuilder()
-                   svy.Add("ID", QType.FillIn, "Interviewer ID").AdminPage = True
-                   svy.Add("SITE", QType.MultipleChoiceChooseOne, "Site", "North", "South").AdminPage = True
-                   svy.Add("FRUIT", QType.MultipleChoiceChooseOne, "Do you like fruit?", "Yes", "No")
+                   Dim svy As SurveyBuilder = AdminPage()
                    run.Start()
                    run.Open(svy)
                    SurveyBuilder.WritePreload(run.PathOf("test.adm"), svy, "ID42", "2")
@@ -69,6 +86,19 @@ Public Class MainTests
                    Assert.Equal("ID42", run.Control(Of QTextBox)(1).Text)
                    Assert.True(CType(run.Choice(2, "2"), RadioButton).Checked)
                    Assert.False(run.Shown(3))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LeavingAFillinKeepsAnAdminPageInPlace()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   run.Begin(AdminPage())
+                   Dim labels = From q In {1, 2} From c In run.Panel(q).Controls.OfType(Of Control)() Where c.Visible Select c
+                   Dim lefts = labels.Select(Function(c) c.Left).ToList()
+                   run.Fill(1, "ID42")
+                   Assert.Equal(lefts, labels.Select(Function(c) c.Left))
+                   Assert.False(run.Survey.VScrollBar1.Visible)
                End Sub)
     End Sub
 
