@@ -247,7 +247,7 @@ Partial Public Class GUIFactory
     Public ReadOnly Property SingleLabel(ByVal index As Integer) As Label
         Get
             index -= 1
-            If index > rbnArray.Count Then Throw New IndexOutOfRangeException()
+            If index >= rbnArray.Count Then Throw New IndexOutOfRangeException()
             If Not rbnArray(index).InUse Then Throw New IndexOutOfRangeException
             Return lblQSingle(index)
         End Get
@@ -330,7 +330,7 @@ Partial Public Class GUIFactory
 
         Get
             index -= 1
-            If index > cbxArray.Count Then Throw New IndexOutOfRangeException()
+            If index >= cbxArray.Count Then Throw New IndexOutOfRangeException()
             If Not cbxArray(index).InUse Then Throw New IndexOutOfRangeException
             Return lblQMulti(index)
         End Get

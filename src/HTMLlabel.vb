@@ -59,6 +59,7 @@ Public Class HTMLlabel
 
         Dim lFont As New System.Drawing.Font("Tahoma", 9, System.Drawing.FontStyle.Regular)
         Dim lbrush As New System.Drawing.SolidBrush(Me.ForeColor) 'forecolor can be set on the main panel now
+        Dim lFormat As New StringFormat(StringFormatFlags.MeasureTrailingSpaces)
         Dim oldStyle As System.Drawing.FontStyle
 
         'Each time we redraw, we reset our x and y
@@ -70,6 +71,8 @@ Public Class HTMLlabel
         If (Me.SourceCollection.Count = 0) And (Me.Text.Length > 0) Then
             Me.SourceChanged()
         End If
+        ' lFont starts regular, so the first item's style is compared with that.
+        Me._style = System.Drawing.FontStyle.Regular
 
         'Here we actually draw the results
         While (SourceCollection.Count > 0)
@@ -79,10 +82,11 @@ Public Class HTMLlabel
             oldStyle = Me._style
             Me._style = SourceFormat.Dequeue() 'get the format for that item.
             If oldStyle <> Me._style Then
+                lFont.Dispose()
                 lFont = New System.Drawing.Font("Tahoma", 9, Me._style) 'style has changed so we need a new font
             End If
             If temp1.Length > 0 Then
-                x1 = e.Graphics.MeasureString(temp1, lFont, New PointF(0, 0), New StringFormat(StringFormatFlags.MeasureTrailingSpaces)) 'get the size, with the space after the word
+                x1 = e.Graphics.MeasureString(temp1, lFont, New PointF(0, 0), lFormat) 'get the size, with the space after the word
                 ' A word that will not fit starts a new line. Example: at x 200 on a 240-wide
                 ' label, a 50-pixel word moves to x 0, one line lower.
                 If (x + x1.Width) > Me.Width Then 'news the space
@@ -91,6 +95,8 @@ Public Class HTMLlabel
                     temp1 = LTrim(temp1) 'no point having white space at the start of the line
                     Me._LayoutHeight = y + x1.Height 'set out height for the outer control
                 ElseIf temp1 = vbCr Then 'create a new line and moce down
+                    ' A lone cr can measure two lines high; the break is one line, as high as a space.
+                    x1 = New SizeF(0, e.Graphics.MeasureString(" ", lFont, New PointF(0, 0), lFormat).Height)
                     x = 0
                     y += x1.Height
                     Me._LayoutHeight = (y + x1.Height)
@@ -100,6 +106,7 @@ Public Class HTMLlabel
             x += x1.Width 'track left-right position
 
         End While
+        lFont.Dispose() : lbrush.Dispose() : lFormat.Dispose()
 
         ' If nothing wrapped or broke, the height is one line, measured from the last item.
         If Me._LayoutHeight = 0 Then Me._LayoutHeight = x1.Height 'they asked for the height before any left right drawing - we are probably 1 line - set height to a line.
@@ -151,7 +158,10 @@ Public Class HTMLlabel
 
             'gather a line break
             If nextch.Equals(cr) Or nextch.Equals(lf) Then
+                If temp.Length > 0 Then Return temp ' the word first; the line break is the next item
                 Me._start += 1
+                ' A Windows line ending, cr then lf, is one line break.
+                If nextch.Equals(cr) And Mid(Me._source, Me._start + 1, 1) = vbLf Then Me._start += 1
                 temp = temp.Append(cr)
                 Return temp ' line break item
             End If
@@ -171,7 +181,7 @@ Public Class HTMLlabel
 
     ''' <summary>
     ''' Entered with ch on '&lt;'. Styles are added and subtracted rather than OR-ed:
-    ''' &lt;b&gt;&lt;i&gt; gives 3, then &lt;/i&gt; gives 1. Any other letter resets the style to
+    ''' &lt;b&gt;&lt;i&gt; gives 3, then &lt;/i&gt; gives 1. Any other tag name resets the style to
     ''' Regular. Leaves ch on the first character after '&gt;'.
     ''' </summary>
     Private Function GetTag(ByRef ch As Char) As Char
@@ -204,6 +214,12 @@ Public Class HTMLlabel
         End If
 
         Me.IgnoreWhitespace(ch)
+        ' A longer name, such as br, is none of b, i or u: like any other tag it resets the style,
+        ' and the rest of it is skipped.
+        Do While ch <> ">"c And ch <> Chr(0) And Me._start < (Me._source.Length - 1)
+            Me._style = 0
+            Me.IgnoreWhitespace(ch)
+        Loop
         If ch = ">"c Then
             Me._start += 1
             ch = Me._source.Chars(_start)
@@ -242,14 +258,15 @@ Public Class HTMLlabel
     End Sub
 
     ''' <summary>
-    ''' Does nothing while items are still queued, so callers must clear both queues first. _style
-    ''' is not reset here, so parsing starts from whatever style the previous parse or paint left.
+    ''' Does nothing while items are still queued, so callers must clear both queues first. Parsing
+    ''' starts from the Regular style.
     ''' </summary>
     Public Sub SourceChanged()
 
         If Me.SourceCollection.Count > 0 Then Exit Sub
         'place items in a cueue to be drawn
         Me._start = 0
+        Me._style = System.Drawing.FontStyle.Regular
         Do
             Me.temp = Me.parse() ' get the previous or next item
             temp1 = temp.ToString

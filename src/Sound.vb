@@ -89,7 +89,16 @@ Public Class Sound
 	Public Sub New(ByVal stream As Stream)
 		' VB array bounds are upper bounds, so the buffer holds stream.Length + 1 bytes.
 		Me.m_soundBytes = New Byte(stream.Length) {}
-		stream.Read(Me.m_soundBytes, 0, Fix(stream.Length))
+		' Read may return fewer bytes than asked, so it is called until the stream is read.
+		Dim intRead As Integer = 0
+		Dim intLast As Integer
+		Do
+			intLast = stream.Read(Me.m_soundBytes, intRead, Fix(stream.Length) - intRead)
+			intRead += intLast
+		Loop While intLast > 0 And intRead < stream.Length
+		' Asynchronous playback reads the bytes after PlaySound returns, so they are pinned
+		' where the garbage collector cannot move them until this object is collected.
+		Me.m_pinnedBytes = GCHandle.Alloc(Me.m_soundBytes, GCHandleType.Pinned)
 		Me.m_fileName = Nothing
 	End Sub
 	'_________________________
@@ -137,6 +146,7 @@ Public Class Sound
 	 ByVal flags As Integer) As Integer
 	Private Declare Function waveOutSetVolume Lib "CoreDll.dll" (ByVal hMod As IntPtr, ByVal dwVolume As Integer) As Integer
 	Private m_soundBytes As Byte()
+	Private m_pinnedBytes As GCHandle
 	Private m_fileName As String
 	Public Property fName() As String
 		Get
@@ -148,4 +158,8 @@ Public Class Sound
 			Me.m_soundBytes = Nothing
 		End Set
 	End Property
+	Protected Overrides Sub Finalize()
+		If Me.m_pinnedBytes.IsAllocated Then Me.m_pinnedBytes.Free()
+		MyBase.Finalize()
+	End Sub
 End Class

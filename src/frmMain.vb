@@ -86,7 +86,7 @@ Public Class frmMain
                 bolBtnBack = True
                 bolSupQNum = False
             Finally
-                reader.Close()
+                If Not IsNothing(reader) Then reader.Close()
                 cbxBackEnabled.Checked = bolBtnBack
                 cbxSuppressNum.Checked = bolSupQNum
             End Try
@@ -132,7 +132,7 @@ Public Class frmMain
 
     Public Shared Sub Main()
         Application.Run(New frmMain())
-        If bolTraceLog Then
+        If bolTraceLog And Not IsNothing(wLog) Then
             wLog.Close()
 
         End If
@@ -167,7 +167,7 @@ Public Class frmMain
                     MsgBox(ex.Message & "/nError writing to TraceLog.  TraceLog Discontinued")
                     bolTraceLog = False
                 Finally
-                    wLog.Close()
+                    If Not IsNothing(wLog) Then wLog.Close()
                 End Try
             End If
         Catch ex As MemberAccessException
@@ -426,11 +426,13 @@ Public Class frmMain
                     MsgBox(ex.Message & "/nError writing to TraceLog.  TraceLog Discontinued")
                     bolTraceLog = False
                 Finally
-                    wLog.Close()
+                    If Not IsNothing(wLog) Then wLog.Close()
                 End Try
             End If
         Catch ex As System.IO.IOException
             MsgBox("Error Reading Temp File.")
+        Finally
+            If Not IsNothing(intFile) Then intFile.Close()
         End Try
         Cursor.Current = Cursors.Default
 
@@ -455,21 +457,26 @@ Public Class frmMain
             Dim fs As New System.IO.FileStream(AdminPreloadFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim BinaryReader As New System.IO.BinaryReader(fs)
 
-            index = 1
-            Do While SurveyQ(index).AdminPage
-                If SurveyQ(index).QType = QType.MultipleChoiceChooseOne Or SurveyQ(index).QType = QType.MultipleChoiceChooseMultiple Or SurveyQ(index).QType = QType.TrueFalse Or SurveyQ(index).QType = QType.List Then
-                    temp = BinaryReader.ReadString
-                    SurveyQ(index).DefaultAnswer = BinaryReader.ReadString
-                ElseIf SurveyQ(index).QType = QType.FillIn Then
-                    temp = BinaryReader.ReadString
-                    SurveyQ(index).DefaultAnswer = "1"
-                    SurveyQ(index).AnswerText(1) = BinaryReader.ReadString
-                End If
-                index = index + 1
-            Loop
-
-            BinaryReader.Close()
-            fs.Close()
+            Try
+                index = 1
+                Do While SurveyQ(index).AdminPage
+                    If SurveyQ(index).QType = QType.MultipleChoiceChooseOne Or SurveyQ(index).QType = QType.MultipleChoiceChooseMultiple Or SurveyQ(index).QType = QType.TrueFalse Or SurveyQ(index).QType = QType.List Then
+                        temp = BinaryReader.ReadString
+                        SurveyQ(index).DefaultAnswer = BinaryReader.ReadString
+                    ElseIf SurveyQ(index).QType = QType.FillIn Then
+                        temp = BinaryReader.ReadString
+                        SurveyQ(index).DefaultAnswer = "1"
+                        SurveyQ(index).AnswerText(1) = BinaryReader.ReadString
+                    End If
+                    index = index + 1
+                Loop
+            Catch ex As System.IO.EndOfStreamException
+                'The preload ends before the admin page does; the answers read so far stay
+                MsgBox("Error Reading Preload File.")
+            Finally
+                BinaryReader.Close()
+                fs.Close()
+            End Try
         End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
@@ -555,9 +562,9 @@ Public Class frmMain
                 writer.WriteLine(bolBtnBack.ToString)
                 writer.WriteLine(bolSupQNum.ToString)
             Catch ex As Exception
-
+                MsgBox(ex.Message & vbNewLine & "Error writing SEDCA.ini.  Options not saved.")
             Finally
-                writer.Close()
+                If Not IsNothing(writer) Then writer.Close()
             End Try
         End If
     End Sub

@@ -59,6 +59,7 @@ Public Class frmSurveyClass
         Dim myBrushF As New SolidBrush(SystemColors.InactiveCaption)
 
         e.Graphics.DrawLine(myPen, 0, 0, vCenter * 2, 0)
+        myPen.Dispose() : myBrush.Dispose() : myBrushF.Dispose()
 
     End Sub
 
@@ -78,6 +79,7 @@ Public Class frmSurveyClass
             e.Graphics.DrawRectangle(myPen, 0, 0, 23, 23)
 
         End If
+        myPen.Dispose() : myBrush.Dispose() : myBrushF.Dispose()
 
     End Sub
 
@@ -101,6 +103,7 @@ Public Class frmSurveyClass
             e.Graphics.FillPolygon(myBrushF, myPlay)
             e.Graphics.DrawRectangle(myPen, 0, 0, 23, 23)
         End If
+        myPen.Dispose() : myBrush.Dispose() : myBrushF.Dispose()
     End Sub
 
     Private Sub picVolume_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picVolume.Paint
@@ -136,6 +139,7 @@ Public Class frmSurveyClass
             e.Graphics.DrawLine(myPenF, 15, 15, 20, 19)
             e.Graphics.DrawRectangle(myPen, 0, 0, 23, 23)
         End If
+        myPen.Dispose() : myPenF.Dispose() : myBrush.Dispose() : myBrushF.Dispose()
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
@@ -277,7 +281,7 @@ Public Class frmSurveyClass
                 MsgBox(e1.Message & "/nError writing to TraceLog.  TraceLog Discontinued", MsgBoxStyle.OkOnly)
                 bolTraceLog = False
             Finally
-                wLog.Close()
+                If Not IsNothing(wLog) Then wLog.Close()
             End Try
         End If
         ' Assigning Nothing to an Integer gives 0. Clearing both values makes the next page
@@ -406,7 +410,7 @@ Public Class frmSurveyClass
                     MsgBox(e1.Message & "/nError writing to TraceLog.  TraceLog Discontinued", MsgBoxStyle.OkOnly)
                     bolTraceLog = False
                 Finally
-                    wLog.Close()
+                    If Not IsNothing(wLog) Then wLog.Close()
                 End Try
             End If
             'Cancel Hide Logic on Current Question
@@ -451,8 +455,8 @@ Public Class frmSurveyClass
         End If
         If SurveyQ(CurrentQuestion).SectionHeader <> SectionHeader Then
             'Repaint SectionHeader
+            SectionHeader = SurveyQ(CurrentQuestion).SectionHeader
             If SectionHeader > 0 Then
-                SectionHeader = SurveyQ(CurrentQuestion).SectionHeader
                 lblSectionHeader.Text = SurveyQ(SectionHeader).Text
                 lblSectionHeader.Height = SurveyQ(SectionHeader).Height
                 pnlSectionHeader.Height = lblSectionHeader.Height + 12
@@ -1018,7 +1022,7 @@ Public Class frmSurveyClass
                         myFactory(CurrentPanel).Height = SurveyQ(CurrentQuestion).screenHeight
                         scrnTop += myFactory(CurrentPanel).Height
                     End If
-                    If (scrnTop <= pnlControl.Top Or CurrentPanel = 1) And CurrentButton + SurveyQ(CurrentQuestion).index <= 10 Then
+                    If (scrnTop <= pnlControl.Top Or CurrentPanel = 1) And CurrentCheckBox + SurveyQ(CurrentQuestion).index <= 10 Then
                         CurrentCheckBox += SurveyQ(CurrentQuestion).index
                         CurrentPanel += 1
                         CurrentQuestion += 1
@@ -1034,8 +1038,8 @@ Public Class frmSurveyClass
                     myFactory(CurrentPanel).Height = SurveyQ(CurrentQuestion).screenHeight
                     scrnTop += myFactory(CurrentPanel).Height
                     If scrnTop <= pnlControl.Top Or CurrentPanel = 1 Then
-                        intLastMatrixHeader = CurrentQ
-                        intMatrixStack.Push(CurrentQ)
+                        intLastMatrixHeader = CurrentQuestion
+                        intMatrixStack.Push(CurrentQuestion)
                         CurrentQuestion += 1
                         CurrentPanel += 1
                         CurrentMatrix += 1
@@ -1211,10 +1215,17 @@ Public Class frmSurveyClass
             File.Delete(storagePath & "\temp.tsv")
             Return True
         Catch e1 As IOException
+            ' The file is let go before the retry; on a full card its close fails as well.
+            Try
+                fsResults.Close()
+            Catch
+            End Try
             If Not storagePath = "\My Documents" Then
                 MsgBox(e1.Message & "/nNot Enough Space.  Results will be saved in PDA Main Memory.", MsgBoxStyle.OkOnly)
                 storagePath = "\My Documents"
                 Return SaveResults()
+            Else
+                MsgBox(e1.Message & vbNewLine & "Results could not be saved.", MsgBoxStyle.OkOnly)
             End If
         End Try
     End Function
@@ -1274,10 +1285,16 @@ Public Class frmSurveyClass
             wTemp.Close()
             fsTemp.Close()
         Catch e1 As IOException
+            Try
+                fsTemp.Close()
+            Catch
+            End Try
             If Not storagePath = "\My Documents" Then
                 MsgBox(e1.Message & "/nNot Enough Space.  Temp.tsv will be saved in PDA Main Memory.", MsgBoxStyle.OkOnly)
                 storagePath = "\My Documents"
                 Call QuickSave()
+            Else
+                MsgBox(e1.Message & vbNewLine & "Temp.tsv could not be saved.", MsgBoxStyle.OkOnly)
             End If
         End Try
     End Sub

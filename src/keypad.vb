@@ -21,7 +21,7 @@ Partial Public Class keypad
     ''' </summary>
     Private Sub keypad_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim g As System.Drawing.Graphics
-        g = Me.CreateGraphics
+        g = e.Graphics
 
         Dim myPen As New Pen(SystemColors.WindowFrame)
         Dim myFont As Font = Button0.Font
@@ -32,6 +32,7 @@ Partial Public Class keypad
 
         g.DrawRectangle(myPen, 1, 1, Me.Width - 2, Me.Height - 2)
         g.DrawString("Enter Keycode", myFont, myBlackBrush, 6, 6)
+        myPen.Dispose() : myBlackBrush.Dispose() : myBrush.Dispose()
 
     End Sub
 

@@ -145,4 +145,38 @@ Public Class MainTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ALockedIniStartsWithTheDefaultsAndSavingToItIsReported()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   Using lock As New FileStream(Interview.IniPath, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                       run.Start()
+                       Assert.True(run.Main.Visible)
+                       Assert.Equal("\My Documents", storagePath)
+                       run.Main.mnuToolsOptions.PerformClick()
+                       run.Main.btnSaveOptions.PerformClick()
+                   End Using
+                   Assert.EndsWith("Error writing SEDCA.ini.  Options not saved.", Ui.Messages.Single())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AShortPreloadIsReportedAndItsFileLetGo()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   run.Start()
+                   run.Open(AdminPage())
+                   Using w As New BinaryWriter(File.Create(run.PathOf("test.adm")))
+                       w.Write("ID")
+                       w.Write("ID42")
+                   End Using
+                   Ui.Files.Enqueue(run.PathOf("test.adm"))
+                   run.Main.mnuFileOpenPreload.PerformClick()
+                   Assert.Equal("Error Reading Preload File.", Ui.Messages.Single())
+                   File.Open(run.PathOf("test.adm"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+                   run.Main.btnStart.PerformClick()
+                   Assert.Equal("ID42", run.Control(Of QTextBox)(1).Text)
+               End Sub)
+    End Sub
+
 End Class

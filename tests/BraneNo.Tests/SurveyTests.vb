@@ -198,4 +198,37 @@ Public Class SurveyTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub BackToThePageBeforeASectionShowsNoHeader()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   Dim svy As New SurveyBuilder()
+                   svy.Add("FRUIT", QType.MultipleChoiceChooseOne, "Do you like fruit?", "Yes", "No").PageBrk = True
+                   svy.Add("PART2", QType.SectionHeader, "Drinks")
+                   svy.Add("TEA", QType.MultipleChoiceChooseOne, "Do you like tea?", "Yes", "No")
+                   run.Begin(svy)
+                   run.Choose(1, "1")
+                   run.NextPage()
+                   Assert.True(run.Survey.pnlSectionHeader.Visible)
+                   run.BackPage()
+                   Assert.False(run.Survey.pnlSectionHeader.Visible)
+                   Assert.Equal(0, run.Panel(1).Top)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ResultsThatCannotBeSavedInMainMemoryAreReported()
+        Ui.Run(Sub()
+                   Dim run As New Interview()
+                   File.WriteAllLines(Interview.IniPath, New String() {"9999", run.PathOf("gone"), run.Folder, "-9", "False", "False"})
+                   Dim svy As New SurveyBuilder()
+                   svy.Add("FRUIT", QType.MultipleChoiceChooseOne, "Do you like fruit?", "Yes", "No")
+                   run.Begin(svy)
+                   Assert.Equal("\My Documents", storagePath)
+                   run.Choose(1, "1")
+                   run.NextPage()
+                   Assert.EndsWith("Results could not be saved.", Ui.Messages.Last())
+               End Sub)
+    End Sub
+
 End Class
