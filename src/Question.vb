@@ -169,13 +169,11 @@ Public Class Question
                For ansHeight = 1 To m_index
                   screenHeight = screenHeight + m_answer(ansHeight).AHeight + 6
                Next
-					screenHeight = screenHeight
 				Case QType.MultipleChoiceChooseMultiple
 					screenHeight = Height + 12
                For ansHeight = 1 To m_index
                   screenHeight = screenHeight + m_answer(ansHeight).AHeight + 6
                Next
-					screenHeight = screenHeight
 				Case QType.MatrixColumnHeader
 					screenHeight = m_QHeight + 12
 				Case QType.TrueFalse
@@ -285,7 +283,6 @@ Public Class Question
    End Function
    Public Function QuePlay() As Integer
       QuePlay = m_Sound.QuePlay()
-      QuePlay = QuePlay
    End Function
    Public Sub StopPlay()
       m_Sound.StopPlay()

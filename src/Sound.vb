@@ -51,7 +51,6 @@ Public Class Sound
 		Else
 			Play = WCE_PlaySoundBytes(Me.m_soundBytes, IntPtr.Zero, Flags.SND_MEMORY Or Flags.SND_ASYNC Or Flags.SND_NOSTOP)
 		End If
-		Play = Play
 	End Function
 	'--------------------------------
 	Public Function PlayNoStop() As Integer
@@ -60,7 +59,6 @@ Public Class Sound
 		Else
 			PlayNoStop = WCE_PlaySoundBytes(Me.m_soundBytes, IntPtr.Zero, Flags.SND_MEMORY Or Flags.SND_NOSTOP)
 		End If
-		PlayNoStop = PlayNoStop
 	End Function
 	'--------------------------------------------------
 	Public Function QuePlay() As Integer
@@ -69,7 +67,6 @@ Public Class Sound
 		Else
 			QuePlay = WCE_PlaySoundBytes(Me.m_soundBytes, IntPtr.Zero, Flags.SND_MEMORY Or Flags.SND_NOSTOP)
 		End If
-		QuePlay = QuePlay
 	End Function
 	'__________________________________________
 	Public Sub StopPlay()
