@@ -90,7 +90,7 @@ Public Class Sound
 		Dim intRead As Integer = 0
 		Dim intLast As Integer
 		Do
-			intLast = stream.Read(Me.m_soundBytes, intRead, Fix(stream.Length) - intRead)
+			intLast = stream.Read(Me.m_soundBytes, intRead, stream.Length - intRead)
 			intRead += intLast
 		Loop While intLast > 0 And intRead < stream.Length
 		' Asynchronous playback reads the bytes after PlaySound returns, so they are pinned

@@ -212,7 +212,7 @@ Public Class frmMain
             bolFileOpen = True
             SurveyFile = OpenFileDialog1.FileName
             splitname = Split(SurveyFile, "\")
-            lblSurvey.Text = "Survey Loaded:  " & UCase(CStr(splitname(UBound(splitname))))
+            lblSurvey.Text = "Survey Loaded:  " & UCase(splitname(UBound(splitname)))
             lblSurvey.Visible = True
             Dim fssuv As New System.IO.FileStream(SurveyFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim BinaryReader As New System.IO.BinaryReader(fssuv)
@@ -391,7 +391,7 @@ Public Class frmMain
             CurrentFillin = BinaryReader.ReadInt32
             CurrentListBox = BinaryReader.ReadInt32
             CurrentTF = BinaryReader.ReadInt32
-            SectionHeader = CInt(BinaryReader.ReadInt32)
+            SectionHeader = BinaryReader.ReadInt32
             bolAdminPage = False
             CurrentCheckBox = BinaryReader.ReadInt32
             intMatrixStack = New Stack()
@@ -452,7 +452,7 @@ Public Class frmMain
             bolFileOpen = True
             AdminPreloadFile = OpenFileDialog1.FileName
             splitname = Split(AdminPreloadFile, "\")
-            lblPreload.Text = "Preload Loaded:  " & UCase(CStr(splitname(UBound(splitname))))
+            lblPreload.Text = "Preload Loaded:  " & UCase(splitname(UBound(splitname)))
             lblPreload.Visible = True
             Dim fs As New System.IO.FileStream(AdminPreloadFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim BinaryReader As New System.IO.BinaryReader(fs)

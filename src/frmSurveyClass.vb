@@ -540,8 +540,8 @@ Public Class frmSurveyClass
     Public Sub RadioButton_Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim myQRadioButton As QRadioButton = CType(sender, QRadioButton)
 
-        If myQRadioButton.Toggle And CType(sender, RadioButton).Checked Then
-            CType(sender, RadioButton).Checked = False
+        If myQRadioButton.Toggle And myQRadioButton.Checked Then
+            myQRadioButton.Checked = False
             myQRadioButton.Toggle = False
         End If
         If myQRadioButton.Checked Then myQRadioButton.Toggle = True
@@ -557,7 +557,7 @@ Public Class frmSurveyClass
         ' Checked values set by the loaders do not rewrite DefaultAnswer. Only changes made
         ' while the cursor is Default are recorded.
         If Cursor.Current Is Cursors.Default Then
-            If CType(sender, QRadioButton).Checked Then
+            If myQRadioButton.Checked Then
                 SurveyQ(CType(myQRadioButton.Parent, QPanel).Qnum).DefaultAnswer = myQRadioButton.Value
             Else
                 SurveyQ(CType(myQRadioButton.Parent, QPanel).Qnum).DefaultAnswer = ""
@@ -649,8 +649,8 @@ Public Class frmSurveyClass
         Dim myPanel As QPanel = CType(myTextBox.Parent(), QPanel)
 
         If Cursor.Current Is Cursors.Default Then
-            If myTextBox.TextLength > Val(SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).AnswerValue(0)) And _
-            Val(SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).AnswerValue(0)) > 0 Then
+            If myTextBox.TextLength > Val(SurveyQ(myPanel.Qnum).AnswerValue(0)) And _
+            Val(SurveyQ(myPanel.Qnum).AnswerValue(0)) > 0 Then
                 MsgBox("Your Answer is too long!")
                 e.Cancel = True
                 myValidating = True
@@ -660,11 +660,11 @@ Public Class frmSurveyClass
             Else
                 ' Validation routine. 
                 If myTextBox.TextLength > 0 Then
-                    SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).AnswerText(1) = myTextBox.Text
-                    SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).DefaultAnswer = "1"
+                    SurveyQ(myPanel.Qnum).AnswerText(1) = myTextBox.Text
+                    SurveyQ(myPanel.Qnum).DefaultAnswer = "1"
                 Else
-                    SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).AnswerText(1) = ""
-                    SurveyQ(CType(myTextBox.Parent, QPanel).Qnum).DefaultAnswer = ""
+                    SurveyQ(myPanel.Qnum).AnswerText(1) = ""
+                    SurveyQ(myPanel.Qnum).DefaultAnswer = ""
                 End If
             End If
         End If
