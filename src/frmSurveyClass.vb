@@ -55,11 +55,9 @@ Public Class frmSurveyClass
     Private Sub pnlControl_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlControl.Paint
 
         Dim myPen As New Pen(SystemColors.WindowFrame)
-        Dim myBrush As New SolidBrush(SystemColors.WindowFrame)
-        Dim myBrushF As New SolidBrush(SystemColors.InactiveCaption)
 
         e.Graphics.DrawLine(myPen, 0, 0, vCenter * 2, 0)
-        myPen.Dispose() : myBrush.Dispose() : myBrushF.Dispose()
+        myPen.Dispose()
 
     End Sub
 
@@ -90,12 +88,9 @@ Public Class frmSurveyClass
         Dim myBrushF As New SolidBrush(SystemColors.InactiveBorder)
 
         Dim myPlay(2) As Point
-        Dim myStart As New Point(5, 5)
-        myPlay(0) = myStart
-        myStart = New Point(19, 12)
-        myPlay(1) = myStart
-        myStart = New Point(5, 19)
-        myPlay(2) = myStart
+        myPlay(0) = New Point(5, 5)
+        myPlay(1) = New Point(19, 12)
+        myPlay(2) = New Point(5, 19)
         If HighQ > 0 Then
             e.Graphics.FillPolygon(myBrush, myPlay)
             e.Graphics.DrawRectangle(myPen, 0, 0, 23, 23)
@@ -114,18 +109,12 @@ Public Class frmSurveyClass
         Dim myBrushF As New SolidBrush(SystemColors.InactiveBorder)
 
         Dim myVolume(5) As Point
-        Dim myStart As New Point(3, 9)
-        myVolume(0) = myStart
-        myStart = New Point(6, 9)
-        myVolume(1) = myStart
-        myStart = New Point(11, 3)
-        myVolume(2) = myStart
-        myStart = New Point(11, 19)
-        myVolume(3) = myStart
-        myStart = New Point(6, 13)
-        myVolume(4) = myStart
-        myStart = New Point(3, 13)
-        myVolume(5) = myStart
+        myVolume(0) = New Point(3, 9)
+        myVolume(1) = New Point(6, 9)
+        myVolume(2) = New Point(11, 3)
+        myVolume(3) = New Point(11, 19)
+        myVolume(4) = New Point(6, 13)
+        myVolume(5) = New Point(3, 13)
         If HighQ > 0 Then
             e.Graphics.FillPolygon(myBrush, myVolume)
             e.Graphics.DrawLine(myPen, 15, 8, 20, 3)
@@ -597,8 +586,6 @@ Public Class frmSurveyClass
     ''' validation just failed.
     ''' </summary>
     Public Sub TxtFillin_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim myTextBox As QTextBox = CType(sender, QTextBox)
-
         If CurrentSound > 0 Then
             Timer1.Enabled = True
         End If
