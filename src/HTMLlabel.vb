@@ -10,9 +10,9 @@ Public Class HTMLlabel
     Private _source As String
     Private _style As System.Drawing.FontStyle
     Private temp As New System.Text.StringBuilder
-    Private temp1 As String
+    Private itemText As String
     Private _start As Integer
-    Private y, x As Single, x1 As SizeF
+    Private y, x As Single, itemSize As SizeF
     Private _LayoutHeight As Single
     Private SourceCollection As New Queue
     Private SourceFormat As New Queue
@@ -76,7 +76,7 @@ Public Class HTMLlabel
 
         'Here we actually draw the results
         While (SourceCollection.Count > 0)
-            temp1 = SourceCollection.Dequeue() 'get the next word/item
+            itemText = SourceCollection.Dequeue() 'get the next word/item
             ' FontStyle is a set of flags: Bold 1, Italic 2, Underline 4. A new Font is created
             ' only when an item's style differs from the previous item's.
             oldStyle = Me._style
@@ -85,31 +85,31 @@ Public Class HTMLlabel
                 lFont.Dispose()
                 lFont = New System.Drawing.Font("Tahoma", 9, Me._style) 'style has changed so we need a new font
             End If
-            If temp1.Length > 0 Then
-                x1 = e.Graphics.MeasureString(temp1, lFont, New PointF(0, 0), lFormat) 'get the size, with the space after the word
+            If itemText.Length > 0 Then
+                itemSize = e.Graphics.MeasureString(itemText, lFont, New PointF(0, 0), lFormat) 'get the size, with the space after the word
                 ' A word that will not fit starts a new line. Example: at x 200 on a 240-wide
                 ' label, a 50-pixel word moves to x 0, one line lower.
-                If (x + x1.Width) > Me.Width Then 'news the space
+                If (x + itemSize.Width) > Me.Width Then 'news the space
                     x = 0 'flag a mew line
-                    y += x1.Height 'move onto the next line
-                    temp1 = LTrim(temp1) 'no point having white space at the start of the line
-                    Me._LayoutHeight = y + x1.Height 'set out height for the outer control
-                ElseIf temp1 = vbCr Then 'create a new line and moce down
+                    y += itemSize.Height 'move onto the next line
+                    itemText = LTrim(itemText) 'no point having white space at the start of the line
+                    Me._LayoutHeight = y + itemSize.Height 'set out height for the outer control
+                ElseIf itemText = vbCr Then 'create a new line and moce down
                     ' A lone cr can measure two lines high; the break is one line, as high as a space.
-                    x1 = New SizeF(0, e.Graphics.MeasureString(" ", lFont, New PointF(0, 0), lFormat).Height)
+                    itemSize = New SizeF(0, e.Graphics.MeasureString(" ", lFont, New PointF(0, 0), lFormat).Height)
                     x = 0
-                    y += x1.Height
-                    Me._LayoutHeight = (y + x1.Height)
+                    y += itemSize.Height
+                    Me._LayoutHeight = (y + itemSize.Height)
                 End If
-                e.Graphics.DrawString(temp1, lFont, lbrush, x, y) 'actually draw the word/item
+                e.Graphics.DrawString(itemText, lFont, lbrush, x, y) 'actually draw the word/item
             End If
-            x += x1.Width 'track left-right position
+            x += itemSize.Width 'track left-right position
 
         End While
         lFont.Dispose() : lbrush.Dispose() : lFormat.Dispose()
 
         ' If nothing wrapped or broke, the height is one line, measured from the last item.
-        If Me._LayoutHeight = 0 Then Me._LayoutHeight = x1.Height 'they asked for the height before any left right drawing - we are probably 1 line - set height to a line.
+        If Me._LayoutHeight = 0 Then Me._LayoutHeight = itemSize.Height 'they asked for the height before any left right drawing - we are probably 1 line - set height to a line.
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -269,9 +269,9 @@ Public Class HTMLlabel
         Me._style = System.Drawing.FontStyle.Regular
         Do
             Me.temp = Me.parse() ' get the previous or next item
-            temp1 = temp.ToString
-            If temp1.Length > 0 Then ' only add if we found a new item
-                Me.SourceCollection.Enqueue(temp1)  'this is what was found
+            itemText = temp.ToString
+            If itemText.Length > 0 Then ' only add if we found a new item
+                Me.SourceCollection.Enqueue(itemText)  'this is what was found
                 Me.SourceFormat.Enqueue(_style) 'this is the items style
             End If
 

@@ -158,7 +158,7 @@ Public Class Question
    Public ReadOnly Property screenHeight()
       Get
 			' This gets the height in pixels of the question object.
-			Dim ansHeight As Integer
+			Dim QA As Integer
 			Select Case QType
 				Case QType.SectionHeader
 					screenHeight = m_QHeight + 12	' 12 for underline
@@ -166,13 +166,13 @@ Public Class Question
 					screenHeight = m_QHeight + 24
 				Case QType.MultipleChoiceChooseOne
 					screenHeight = Height + 12
-               For ansHeight = 1 To m_index
-                  screenHeight = screenHeight + m_answer(ansHeight).AHeight + 6
+               For QA = 1 To m_index
+                  screenHeight = screenHeight + m_answer(QA).AHeight + 6
                Next
 				Case QType.MultipleChoiceChooseMultiple
 					screenHeight = Height + 12
-               For ansHeight = 1 To m_index
-                  screenHeight = screenHeight + m_answer(ansHeight).AHeight + 6
+               For QA = 1 To m_index
+                  screenHeight = screenHeight + m_answer(QA).AHeight + 6
                Next
 				Case QType.MatrixColumnHeader
 					screenHeight = m_QHeight + 12
