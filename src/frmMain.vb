@@ -214,12 +214,12 @@ Public Class frmMain
             splitname = Split(SurveyFile, "\")
             lblSurvey.Text = "Survey Loaded:  " & UCase(splitname(UBound(splitname)))
             lblSurvey.Visible = True
-            Dim fssuv As New System.IO.FileStream(SurveyFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Dim BinaryReader As New System.IO.BinaryReader(fssuv)
-            Dim dummy As String, ver() As String, temp As String
+            Dim fsSurvey As New System.IO.FileStream(SurveyFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Dim BinaryReader As New System.IO.BinaryReader(fsSurvey)
+            Dim strVersion As String, ver() As String, temp As String
 
-            dummy = BinaryReader.ReadString
-            ver = Split(dummy, ".")
+            strVersion = BinaryReader.ReadString
+            ver = Split(strVersion, ".")
             surveyVersion = Double.Parse(ver(1) & "." & ver(2), System.Globalization.CultureInfo.InvariantCulture)
             SurveyTitle = BinaryReader.ReadString
             splitname = Split(SurveyTitle, "¦")
@@ -306,7 +306,7 @@ Public Class frmMain
             Loop
 
             BinaryReader.Close()
-            fssuv.Close()
+            fsSurvey.Close()
             CurrentPanel = 1
             CurrentPage = 1
             CurrentQuestion = 0
@@ -335,13 +335,13 @@ Public Class frmMain
 
     Private Sub mnuFileOpenIncomplete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpenIncomplete.Click
 
-        Dim index As Integer, intAnswer As Integer, intFile As System.IO.FileStream
+        Dim index As Integer, intAnswer As Integer, fsTemp As System.IO.FileStream
         Dim temp As String, BinaryReader As System.IO.BinaryReader
 
         Try
 
-            intFile = New System.IO.FileStream(storagePath & "\temp.tsv", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            BinaryReader = New System.IO.BinaryReader(intFile)
+            fsTemp = New System.IO.FileStream(storagePath & "\temp.tsv", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            BinaryReader = New System.IO.BinaryReader(fsTemp)
             Cursor.Current = Cursors.WaitCursor
             temp = BinaryReader.ReadString
             If temp <> SurveyFile Then
@@ -396,7 +396,7 @@ Public Class frmMain
             CurrentCheckBox = BinaryReader.ReadInt32
             intMatrixStack = New Stack()
             BinaryReader.Close()
-            intFile.Close()
+            fsTemp.Close()
 
             If SectionHeader > 0 Then
                 frmSurvey.lblSectionHeader.Text = SurveyQ(CurrentQuestion).Text
@@ -432,7 +432,7 @@ Public Class frmMain
         Catch ex As System.IO.IOException
             MsgBox("Error Reading Temp File.")
         Finally
-            If Not IsNothing(intFile) Then intFile.Close()
+            If Not IsNothing(fsTemp) Then fsTemp.Close()
         End Try
         Cursor.Current = Cursors.Default
 

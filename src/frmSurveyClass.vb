@@ -81,7 +81,7 @@ Public Class frmSurveyClass
 
     End Sub
 
-    Private Sub picStart_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picPlay.Paint
+    Private Sub picPlay_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picPlay.Paint
 
         Dim myPen As New Pen(SystemColors.WindowFrame)
         Dim myBrush As New SolidBrush(SystemColors.WindowFrame)
@@ -1098,8 +1098,8 @@ Public Class frmSurveyClass
         Dim strQuestions As String
         Dim fsResults As FileStream
         Dim i, j As Integer
-        Dim testQID As String
-        Dim matchQID As String
+        Dim testAnswer As String
+        Dim matchValue As String
         Dim wResults As StreamWriter
         Try
             fsResults = New FileStream(storagePath & "\results.txt", FileMode.Append)
@@ -1145,9 +1145,9 @@ Public Class frmSurveyClass
                     Else
                         strAnswers += "'"
                         For j = 1 To SurveyQ(i).index
-                            matchQID = Trim(Str(j)) & "|"
-                            testQID = SurveyQ(i).DefaultAnswer
-                            If InStr(testQID, matchQID) Then
+                            matchValue = Trim(Str(j)) & "|"
+                            testAnswer = SurveyQ(i).DefaultAnswer
+                            If InStr(testAnswer, matchValue) Then
                                 strAnswers = strAnswers & SurveyQ(i).AnswerValue(j) & "|"
                             End If
                         Next j
@@ -1225,7 +1225,7 @@ Public Class frmSurveyClass
     Private Sub QuickSave()
         Dim fsTemp As FileStream
         Dim i As Integer
-        Dim tempQuestion As Integer
+        Dim intAnswer As Integer
         Dim wTemp As BinaryWriter
         Try
             fsTemp = New FileStream(storagePath & "\temp.tsv", FileMode.Create)
@@ -1250,9 +1250,9 @@ Public Class frmSurveyClass
                 wTemp.Write(SurveyQ(i).index)
                 wTemp.Write(intAnswers(i))
                 ' Writes index + 1 text/value pairs, starting from slot 0.
-                For tempQuestion = 0 To SurveyQ(i).index
-                    wTemp.Write(SurveyQ(i).AnswerText(tempQuestion))
-                    wTemp.Write(SurveyQ(i).AnswerValue(tempQuestion))
+                For intAnswer = 0 To SurveyQ(i).index
+                    wTemp.Write(SurveyQ(i).AnswerText(intAnswer))
+                    wTemp.Write(SurveyQ(i).AnswerValue(intAnswer))
                 Next
             Next i
             wTemp.Write(CurrentQuestion)
